@@ -1,0 +1,4 @@
+Namespace Cylaza.Mediware.CAS.Domain
+    Public Class ReceiptDTO
+    End Class
+End Namespace

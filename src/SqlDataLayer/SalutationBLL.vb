@@ -1,0 +1,4 @@
+Namespace Cylaza.Mediware.CAS.SqlDataLayer
+    Public Class SalutationBLL
+    End Class
+End Namespace
