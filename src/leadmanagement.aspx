@@ -82,7 +82,7 @@
                             <input type="text" id="txtAddress3" runat="server" /> <input type="text" id="txtAddress4" runat="server" /></td>
                     </tr>
                     <tr id="trRegion" runat="server">
-                        <td id="td1" runat="server">Region <input type="text" id="txtRegion" runat="server" /><input type="hidden" id="hidRegion" runat="server" />
+                        <td id="td1" runat="server" colspan="2">Region <input type="text" id="txtRegion" runat="server" /><input type="hidden" id="hidRegion" runat="server" />
                             Pin <input type="text" id="txtPin" runat="server" /></td>
                     </tr>
                     <tr>
