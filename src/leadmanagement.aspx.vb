@@ -660,11 +660,12 @@ Public Class Leadmanagement
             ' registration date.
             _leadDto.FinYear = _localSettingsBLL.GetFinancialYear(DateTime.Now.Date)
             result = _leadBLL.SaveLeadStatus(_leadDto)
-            ' On success the form is reset for the next entry. On failure SavePage returns False
-            ' without showing a message of its own.
+            ' On success the form is reset for the next entry, which is a new lead. On failure
+            ' SavePage returns False without showing a message of its own.
             If result Then
                 _genfun.RunScript(Me, "ShowError('Info','Data saved successfully')", True)
                 CleanLabels()
+                hidPrevSlno.Value = String.Empty
                 chkWithPt.Checked = False
                 cmbEnqFr.ClearSelection()
 

@@ -62,8 +62,8 @@ Public Module Site
     End Function
 
     Private Function Attribute(tag As String, name As String) As String
-        Dim found As Match = Regex.Match(tag, "\s" & name & "=""([^""]*)""")
-        Return If(found.Success, WebUtility.HtmlDecode(found.Groups(1).Value), Nothing)
+        Dim found As Match = Regex.Match(tag, "(^|\s)" & name & "=""([^""]*)""")
+        Return If(found.Success, WebUtility.HtmlDecode(found.Groups(2).Value), Nothing)
     End Function
 
     ''' <summary>The value that the page shows in the input, or the option selected in the list.</summary>
