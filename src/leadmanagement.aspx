@@ -7,9 +7,7 @@
     <script>
         // Shows a warning or a note from the server to the user.
         function ShowError(type, message) {
-            var box = document.getElementById('divMessage');
-            box.className = type;
-            box.textContent = type + ': ' + message;
+            alert(type + ': ' + message);
         }
         // Fills the age in years, months and days from a date of birth in dd/mm/yyyy.
         function SetAge(dob) {
@@ -25,7 +23,6 @@
     </script>
 </head>
 <body>
-    <div id="divMessage"></div>
     <form id="form1" runat="server">
         <asp:ScriptManager ID="ScriptManager1" runat="server" />
         <asp:UpdateProgress ID="divLoadMessage" runat="server" AssociatedUpdatePanelID="UpdatePanel2">

@@ -427,6 +427,7 @@ Public Class Leadmanagement
         txtAgeMonths.Disabled = False
         txtAgeYears.Disabled = False
         txtDOB.Disabled = False
+        txtEmail.Disabled = False
         txtSourceInfo.Value = String.Empty
         txtdescription.Value = String.Empty
         txtleadtitle.Value = String.Empty
