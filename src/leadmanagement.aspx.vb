@@ -305,7 +305,8 @@ Public Class Leadmanagement
                     txtFirstName.Attributes.Add("title", dt.Rows(0)("FIRSTNAME").ToString)
                 End If
                 ' Without a birth date, the stored age parts are used, and each null part becomes
-                ' "00". With a date, the client-side SetAge fills the age fields from it.
+                ' "00", and the date box is left open for the user to fill in. With a date, the
+                ' client-side SetAge fills the age fields from it.
                 If IsDBNull(dt.Rows(0)("PTD_DOB")) Then
                     txtAgeYears.Value = IIf(IsDBNull(dt.Rows(0)("PTN_YEARAGE")), "00", dt.Rows(0)("PTN_YEARAGE"))
                     txtAgeMonths.Value = IIf(IsDBNull(dt.Rows(0)("PTN_MONTHAGE")), "00", dt.Rows(0)("PTN_MONTHAGE"))
@@ -376,7 +377,7 @@ Public Class Leadmanagement
                 txtAgeDays.Disabled = True
                 txtAgeMonths.Disabled = True
                 txtAgeYears.Disabled = True
-                txtDOB.Disabled = True
+                txtDOB.Disabled = Not IsDBNull(dt.Rows(0)("PTD_DOB"))
                 txtEmail.Disabled = True
 
 
@@ -452,7 +453,7 @@ Public Class Leadmanagement
         txtFollowupDate.Value = Nothing
     End Sub
     Public Function IsEmail(ByVal email As String) As Boolean
-        Static _emailRegex As New Regex("^[_a-z0-9-]+(.[a-z0-9-]+)@[a-z0-9-]+(.[a-z0-9-]+)*(.[a-z]{2,4})$")
+        Static _emailRegex As New Regex("^[_a-z0-9-]+(\.[a-z0-9-]+)*@[a-z0-9-]+(\.[a-z0-9-]+)*(\.[a-z]{2,})$", RegexOptions.IgnoreCase)
         Return _emailRegex.IsMatch(email)
     End Function
     ''' <summary>
@@ -479,7 +480,8 @@ Public Class Leadmanagement
                     Return False
                 End If
             End If
-            ' A "P" enquiry needs both the ticked box and an id.
+            ' A "P" enquiry needs both the ticked box and the id of a patient that ValidationForPt
+            ' accepts.
             If cmbEnqFr.SelectedValue = "P" Then
 
                 If chkWithPt.Checked = False Then
@@ -490,6 +492,8 @@ Public Class Leadmanagement
                     RunScript("ShowError('Warning','Patient Id cannot be blank');", False)
                     txtPatientID.Disabled = False
                     txtPatientID.Focus()
+                    Return False
+                ElseIf ValidationForPt() = False Then
                     Return False
                 End If
 
@@ -596,8 +600,8 @@ Public Class Leadmanagement
                 Return False
             End If
 
-            ' Only emptiness is checked here. A follow-up date that does not parse leaves
-            ' FollowUpDt unset further down, and the save still goes ahead.
+            ' Only emptiness is checked here. A follow-up date that does not parse is rejected
+            ' further down.
             If txtFollowupDate.Value = "" Then
                 RunScript("ShowError('Warning','Enter Follow up date');", False)
                 txtFollowupDate.Focus()
@@ -642,6 +646,10 @@ Public Class Leadmanagement
             validupto = txtFollowupDate.Value
             If _localGenFun.ConvertToDate(validupto, _DateTime, "dd/MM/yyyy") Then
                 _leadDto.FollowUpDt = _DateTime
+            Else
+                RunScript("ShowError('Warning','Enter valid follow up date in dd/mm/yyyy format');", False)
+                txtFollowupDate.Focus()
+                Return False
             End If
             Dim RegDate As String
             RegDate = txtRegDate.Value

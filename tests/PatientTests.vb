@@ -74,9 +74,14 @@ Public Class PatientTests
     End Sub
 
     <Fact>
-    Public Sub PatientWithoutDateOfBirthShowsTheStoredAgeAndFullName()
+    Public Sub PatientWithoutDateOfBirthShowsTheStoredAgeAndTakesTheDateToSave()
+        Dim ptNo As String = NewPatient(Nothing)
         Dim client = SignIn()
-        Dim page As String = Post(client, GetPage(client, "leadmanagement.aspx"), "chkWithPt=on", "txtPatientID=" & NewPatient(Nothing), "cmbEnqFr=P", "__EVENTTARGET=cmbEnqFr")
+        Dim page As String = Post(client, GetPage(client, "leadmanagement.aspx"), "chkWithPt=on", "txtPatientID=" & ptNo, "cmbEnqFr=P", "__EVENTTARGET=cmbEnqFr")
         Assert.Equal({"LATHA NAIR", "", "40", "00", "3"}, Demographics.Take(5).Select(Function(id) Value(page, id)))
+        Assert.False(IsDisabled(page, "txtDOB"))
+        Dim saved As String = Post(client, page, "txtDOB=15/06/1985", "cmbLeadType=HC", "cmbPrefCom=PH", "txtleadtitle=Review", "txtdescription=Knee pain", "txtFollowupDate=05/01/2027", "btSave=Save")
+        Assert.Equal({"Info: Data saved successfully"}, Messages(saved))
+        Assert.Equal(1, Query("SELECT * FROM LEAD WHERE LDC_PTNO = @p0 AND LDD_DOB = '1985-06-15' AND LDN_YEARAGE = 40", ptNo).Rows.Count)
     End Sub
 End Class

@@ -18,17 +18,17 @@ Public Class SaveTests
     Public Sub SavesANewLeadAndOpensItAgain()
         Dim client = SignIn()
         Dim mobile As String = UniqueMobile()
-        ' The gender follows the title (Mrs.), whatever is posted.
-        Dim saved As String = Post(client, GetPage(client, "leadmanagement.aspx"), NewLead(mobile).Append("cmbGender=M").ToArray())
+        ' The gender follows the title (Mrs.), whatever is posted. The e-mail has capitals and two dots.
+        Dim saved As String = Post(client, GetPage(client, "leadmanagement.aspx"), NewLead(mobile).Concat({"cmbGender=M", "txtEmail=Asha.K.Menon@Example.health"}).ToArray())
         Assert.Equal({"Info: Data saved successfully"}, Messages(saved))
         Assert.Equal("", Value(saved, "txtFirstName"))
         Dim row As DataRow = Query("SELECT l.*, CURDATE() AS TODAY, f.FYC_CODE AS THISYEAR FROM LEAD l JOIN FINYEAR f ON CURDATE() BETWEEN f.FYD_FROM AND f.FYD_TO WHERE LDC_LOPHONE = @p0", mobile).Rows.Cast(Of DataRow).Single()
-        Assert.Equal({"O", "ASHA MENON", "2", "F", "asha@example.com", "INDIAN", "IN", "KL", "S", "M", "WEB", "SUR", "EM", "TESTER", "H1", row("THISYEAR").ToString()},
+        Assert.Equal({"O", "ASHA MENON", "2", "F", "Asha.K.Menon@Example.health", "INDIAN", "IN", "KL", "S", "M", "WEB", "SUR", "EM", "TESTER", "H1", row("THISYEAR").ToString()},
                      {"LDC_FOR", "LDC_PTNAME", "SA_CODE", "LDC_SEX", "LDC_EMAIL", "LDC_NATIONALITY", "NC_CODE", "ST_CODE", "RG_CODE", "RE_CODE", "IS_CODE", "LTC_CODE", "CTC_CODE", "USC_CODE", "MHC_CODE", "FYC_CODE"}.Select(Function(c) row(c).ToString()))
         Assert.Equal({New Date(1990, 2, 10), New Date(2026, 12, 20), CDate(row("TODAY"))}, {CDate(row("LDD_DOB")), CDate(row("LDD_FDATE")), CDate(row("LDD_DATE"))})
 
         Dim opened As String = GetPage(client, "leadmanagement.aspx?ldcslno=" & row("LDN_SLNO").ToString())
-        Dim shown = {"O", "2", "ASHA MENON", "F", "10/02/1990", "36", "10", "5", "12 Lake Road", "682020", mobile, "asha@example.com", "KERALA", "INDIAN", "SOUTH", "MOTHER", "WEBSITE", "SUR", "EM", "Knee replacement", "Asks about the cost", "20/12/2026"}
+        Dim shown = {"O", "2", "ASHA MENON", "F", "10/02/1990", "36", "10", "5", "12 Lake Road", "682020", mobile, "Asha.K.Menon@Example.health", "KERALA", "INDIAN", "SOUTH", "MOTHER", "WEBSITE", "SUR", "EM", "Knee replacement", "Asks about the cost", "20/12/2026"}
         Assert.Equal(shown, {"cmbEnqFr", "cmbtitle", "txtFirstName", "cmbGender", "txtDOB", "txtAgeYears", "txtAgeMonths", "txtAgeDays", "txtAddress1", "txtPin", "txtMobile", "txtEmail", "txtState", "txtNationality", "txtRegion", "txtRelation", "txtSourceInfo", "cmbLeadType", "cmbPrefCom", "txtleadtitle", "txtdescription", "txtFollowupDate"}.Select(Function(id) Value(opened, id)))
     End Sub
 
@@ -64,6 +64,8 @@ Public Class SaveTests
     <InlineData("Enter Lead Title", "txtleadtitle=")>
     <InlineData("Enter Lead Description", "txtdescription=")>
     <InlineData("Enter Follow up date", "txtFollowupDate=")>
+    <InlineData("Enter valid follow up date in dd/mm/yyyy format", "txtFollowupDate=20-12-2026")>
+    <InlineData("No such patient.", "chkWithPt=on", "cmbEnqFr=P", "txtPatientID=T-NOT-REGISTERED")>
     Public Sub EachCheckStopsTheSaveWithItsWarning(warning As String, ParamArray changes() As String)
         Dim client = SignIn()
         Dim mobile As String = UniqueMobile()
