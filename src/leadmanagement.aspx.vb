@@ -12,10 +12,8 @@ Imports System.Globalization
 Public Class Leadmanagement
     Inherits System.Web.UI.Page
     Dim uscode As String
-    Private _HospSettingDto As New HospitalSettingsDto()
     Dim sexvar As String
     Dim _genfun As New GenFunction
-    Dim _appSetting As AppSettings = New AppSettings()
     Dim _SettingsBLL As New SettingsBLL()
 
 
@@ -44,9 +42,7 @@ Public Class Leadmanagement
                 sexvar = salutationdata.Rows(0)("SAC_SEX").ToString()
                 cmbGender.SelectedValue = sexvar
             End If
-            Dim saluBLL As New SalutationBLL()
             Dim setBll As New SettingsBLL
-            Dim dt As New DataTable
             Dim dtt As New DataTable
             Dim dtc As New DataTable
             Dim dtl As New DataTable
@@ -208,7 +204,6 @@ Public Class Leadmanagement
     ''' </summary>
     Private Function ValidationForPt() As Boolean
         Try
-            Dim _PatientBll As New PatientBLL
             Dim _RegBLL As New RegistrationBLL
             Dim result As String = _RegBLL.CheckValidOpNumber(txtPatientID.Value)
 
@@ -220,7 +215,6 @@ Public Class Leadmanagement
                 Return False
             End If
 
-            Dim deathcheck As Boolean = False
             Dim deathdate As String = ""
             deathdate = _RegBLL.CheckDeathOfPatient(txtPatientID.Value, 0)
             ' "0" means no death entry. Any other returned value stops the lead.
@@ -231,11 +225,9 @@ Public Class Leadmanagement
             End If
 
             Dim check As New DataTable
-            Dim _strblck As String = ""
             Dim _chckblck As String = ""
             check = _RegBLL.CheckBlockPatient(txtPatientID.Value)
             If check.Rows.Count > 0 Then
-                _strblck = check.Rows(0)("PtMsg").ToString()
                 _chckblck = check.Rows(0)("PTC_STOP").ToString()
                 ' Only PTC_STOP = "Y" stops the lead. A block row with any other value lets it
                 ' through.
@@ -270,20 +262,12 @@ Public Class Leadmanagement
     ''' </summary>
     Private Function LoadPatient(Optional ByVal mode As String = "") As Boolean
         Dim _PatientBll As New PatientBLL
-        Dim result As String = ""
         Dim _RegBLL As New RegistrationBLL
-        Dim _PatientDto As New PatientDto
         Dim _genfun As New GenFunction
 
         Dim dt As New DataTable
-        Dim dt1 As New DataTable
-        Dim _hstDto As New HospitalSettingsDto
-
-        Dim _HospSettingBLL As New SettingsBLL()
 
         Try
-
-            _hstDto = _HospSettingBLL.GetHospitalSettings()
 
             If txtPatientID.Value <> "" Then
                 ' hfPatientID holds the converted number. The lookup below uses the text as typed.
@@ -464,9 +448,7 @@ Public Class Leadmanagement
         Dim _leadBLL As New LeadManagementBLL
         Dim _leadDto As New LeadManagementDto
         Dim _localSettingsBLL As New SettingsBLL
-        Dim _receiptDto As New ReceiptDTO
         Dim _localGenFun As New GenFunction
-        Dim dtleadmess As New DataTable
 
         Dim result As Boolean = False
         Try
@@ -690,7 +672,6 @@ Public Class Leadmanagement
         Return True
     End Function
     Protected Sub btSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btSave.ServerClick
-        Dim _clickGenFun As New GenFunction
         ' SavePage shows its own messages, so its result is not needed here.
         SavePage()
     End Sub

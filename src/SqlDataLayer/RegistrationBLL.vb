@@ -34,10 +34,10 @@ Namespace Cylaza.Mediware.CAS.SqlDataLayer
         End Function
 
         ''' <summary>
-        ''' The patient's block row, if any: its message PtMsg and PTC_STOP ("Y" stops the patient).
+        ''' The patient's block row, if any: PTC_STOP ("Y" stops the patient).
         ''' </summary>
         Public Function CheckBlockPatient(ByVal ptNo As String) As DataTable
-            Return GetDataTable("SELECT PTC_MSG AS PtMsg, PTC_STOP FROM PATIENTBLOCK WHERE PTC_PTNO = @ptno", "@ptno", ptNo)
+            Return GetDataTable("SELECT PTC_STOP FROM PATIENTBLOCK WHERE PTC_PTNO = @ptno", "@ptno", ptNo)
         End Function
 
         ''' <summary>

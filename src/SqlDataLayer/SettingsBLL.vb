@@ -1,5 +1,3 @@
-Imports Cylaza.Mediware.CAS.Domain
-
 Namespace Cylaza.Mediware.CAS.SqlDataLayer
     Public Class SettingsBLL
         ''' <summary>
@@ -7,10 +5,6 @@ Namespace Cylaza.Mediware.CAS.SqlDataLayer
         ''' </summary>
         Public Function GetNationality(ByVal nationality As String, ByVal filter1 As String, ByVal filter2 As String) As DataTable
             Return GetDataTable("SELECT NC_CODE, NCC_NATION FROM NATIONALITY WHERE NCC_NATION = @nation", "@nation", nationality)
-        End Function
-
-        Public Function GetHospitalSettings() As HospitalSettingsDto
-            Return New HospitalSettingsDto()
         End Function
 
         ''' <summary>

@@ -1,4 +1,0 @@
-Namespace Cylaza.Mediware.CAS.Domain
-    Public Class ReceiptDTO
-    End Class
-End Namespace

@@ -1,4 +1,0 @@
-Namespace Cylaza.Mediware.CAS.SqlDataLayer
-    Public Class SalutationBLL
-    End Class
-End Namespace
