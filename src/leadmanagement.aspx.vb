@@ -26,10 +26,9 @@ Public Class Leadmanagement
 
         Try
 
-            Dim _objGen As New GenFunction
             Dim regBLL As New RegistrationBLL
             Dim leadBLL As New LeadManagementBLL
-            _objGen.CheckSession()
+            _genfun.CheckSession()
             uscode = Session("UserCode").ToString()
             hfuserCode.Value = uscode
             hfmhcode.Value = Session("HoCode")
@@ -42,7 +41,6 @@ Public Class Leadmanagement
                 sexvar = salutationdata.Rows(0)("SAC_SEX").ToString()
                 cmbGender.SelectedValue = sexvar
             End If
-            Dim setBll As New SettingsBLL
             Dim dtt As New DataTable
             Dim dtc As New DataTable
             Dim dtl As New DataTable
@@ -55,7 +53,7 @@ Public Class Leadmanagement
                 txtNationality.Value = dtdefaul.Rows(0)("OPC_NATION").ToString()
                 If txtNationality.Value <> "" Then
                     Dim _natdata As New DataTable
-                    _natdata = setBll.GetNationality(txtNationality.Value, "", "")
+                    _natdata = _SettingsBLL.GetNationality(txtNationality.Value, "", "")
                     If _natdata.Rows.Count > 0 Then
                         hidNationality.Value = _natdata.Rows(0)("NC_CODE").ToString()
                     End If
@@ -263,7 +261,6 @@ Public Class Leadmanagement
     Private Function LoadPatient(Optional ByVal mode As String = "") As Boolean
         Dim _PatientBll As New PatientBLL
         Dim _RegBLL As New RegistrationBLL
-        Dim _genfun As New GenFunction
 
         Dim dt As New DataTable
 
@@ -368,7 +365,7 @@ Public Class Leadmanagement
             End If
 
         Catch ex As Exception
-            Me._genfun.AddToLogFile("Method : " & MethodInfo.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            _genfun.AddToLogFile("Method : " & MethodInfo.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
         Return True
     End Function
@@ -447,8 +444,6 @@ Public Class Leadmanagement
     Private Function SavePage() As Boolean
         Dim _leadBLL As New LeadManagementBLL
         Dim _leadDto As New LeadManagementDto
-        Dim _localSettingsBLL As New SettingsBLL
-        Dim _localGenFun As New GenFunction
 
         Dim result As Boolean = False
         Try
@@ -517,7 +512,7 @@ Public Class Leadmanagement
             End If
             ' ConvertToDate reports success and fills _DateTime. A date of birth that is not
             ' dd/MM/yyyy is cleared and rejected.
-            If _localGenFun.ConvertToDate(txtDOB.Value, _DateTime, "dd/MM/yyyy") Then
+            If _genfun.ConvertToDate(txtDOB.Value, _DateTime, "dd/MM/yyyy") Then
 
                 _leadDto.PtDOB = _DateTime
 
@@ -626,7 +621,7 @@ Public Class Leadmanagement
             _leadDto.PtPinCode = txtPin.Value
             Dim validupto As String
             validupto = txtFollowupDate.Value
-            If _localGenFun.ConvertToDate(validupto, _DateTime, "dd/MM/yyyy") Then
+            If _genfun.ConvertToDate(validupto, _DateTime, "dd/MM/yyyy") Then
                 _leadDto.FollowUpDt = _DateTime
             Else
                 RunScript("ShowError('Warning','Enter valid follow up date in dd/mm/yyyy format');", False)
@@ -635,7 +630,7 @@ Public Class Leadmanagement
             End If
             Dim RegDate As String
             RegDate = txtRegDate.Value
-            If _localGenFun.ConvertToDate(RegDate, _DateTime, "dd/MM/yyyy") Then
+            If _genfun.ConvertToDate(RegDate, _DateTime, "dd/MM/yyyy") Then
                 _leadDto.LDate = _DateTime
             End If
             ' A non-empty LDCSLNO carries the number of the lead opened through ldcslno.
@@ -649,7 +644,7 @@ Public Class Leadmanagement
             _leadDto.UserCode = Convert.ToString(Session("UserCode"))
             ' The financial year is taken from this server's current date, not from the
             ' registration date.
-            _leadDto.FinYear = _localSettingsBLL.GetFinancialYear(DateTime.Now.Date)
+            _leadDto.FinYear = _SettingsBLL.GetFinancialYear(DateTime.Now.Date)
             result = _leadBLL.SaveLeadStatus(_leadDto)
             ' On success the form is reset for the next entry, which is a new lead. On failure
             ' SavePage returns False without showing a message of its own.
@@ -665,8 +660,7 @@ Public Class Leadmanagement
             End If
 
         Catch ex As Exception
-            Dim _GenFun1 As New GenFunction
-            _GenFun1.AddToLogFile("Method : " & MethodInfo.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            _genfun.AddToLogFile("Method : " & MethodInfo.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
             Return False
         End Try
         Return True
