@@ -11,8 +11,6 @@ Imports System.Globalization
 
 Public Class Leadmanagement
     Inherits System.Web.UI.Page
-    Dim uscode As String
-    Dim sexvar As String
     Dim _genfun As New GenFunction
     Dim _SettingsBLL As New SettingsBLL()
 
@@ -29,21 +27,15 @@ Public Class Leadmanagement
             Dim regBLL As New RegistrationBLL
             Dim leadBLL As New LeadManagementBLL
             _genfun.CheckSession()
-            uscode = Session("UserCode").ToString()
-            hfuserCode.Value = uscode
+            hfuserCode.Value = Session("UserCode").ToString()
             hfmhcode.Value = Session("HoCode")
-            Dim salutationdata As New DataTable
             ' On the first request the title list is not bound yet, so the empty selection is
             ' passed. That is the same argument used below to fill the list, so gender comes from
             ' its first row.
-            salutationdata = regBLL.GetSalutationForRegistration(cmbtitle.SelectedValue)
+            Dim salutationdata As DataTable = regBLL.GetSalutationForRegistration(cmbtitle.SelectedValue)
             If salutationdata.Rows.Count > 0 Then
-                sexvar = salutationdata.Rows(0)("SAC_SEX").ToString()
-                cmbGender.SelectedValue = sexvar
+                cmbGender.SelectedValue = salutationdata.Rows(0)("SAC_SEX").ToString()
             End If
-            Dim dtt As New DataTable
-            Dim dtc As New DataTable
-            Dim dtl As New DataTable
 
             ' Fills the default nationality only when the box is empty. If
             ' GetPatientRegistrationDetails returns no rows, Rows(0) throws, the catch logs it,
@@ -52,8 +44,7 @@ Public Class Leadmanagement
                 Dim dtdefaul As DataTable = regBLL.GetPatientRegistrationDetails()
                 txtNationality.Value = dtdefaul.Rows(0)("OPC_NATION").ToString()
                 If txtNationality.Value <> "" Then
-                    Dim _natdata As New DataTable
-                    _natdata = _SettingsBLL.GetNationality(txtNationality.Value, "", "")
+                    Dim _natdata As DataTable = _SettingsBLL.GetNationality(txtNationality.Value, "", "")
                     If _natdata.Rows.Count > 0 Then
                         hidNationality.Value = _natdata.Rows(0)("NC_CODE").ToString()
                     End If
@@ -64,21 +55,18 @@ Public Class Leadmanagement
             ' Lists are bound only on the first request and kept in view state after that. The
             ' "--Select--" item has value "0", and SavePage treats "0" as no choice.
             If Not IsPostBack Then
-                dtt = regBLL.GetSalutationForRegistration("")
-                cmbtitle.DataSource = dtt
+                cmbtitle.DataSource = regBLL.GetSalutationForRegistration("")
                 cmbtitle.DataTextField = "SaAlias"
                 cmbtitle.DataValueField = "SaCode"
                 cmbtitle.DataBind()
 
-                dtc = leadBLL.GetCommunicationForLead("")
-                cmbPrefCom.DataSource = dtc
+                cmbPrefCom.DataSource = leadBLL.GetCommunicationForLead("")
                 cmbPrefCom.DataTextField = "CTC_DESC"
                 cmbPrefCom.DataValueField = "CTC_CODE"
                 cmbPrefCom.DataBind()
                 cmbPrefCom.Items.Insert(0, New ListItem("--Select--", "0"))
 
-                dtl = leadBLL.GetLeadType("")
-                cmbLeadType.DataSource = dtl
+                cmbLeadType.DataSource = leadBLL.GetLeadType("")
                 cmbLeadType.DataTextField = "LTC_DESC"
                 cmbLeadType.DataValueField = "LTC_CODE"
                 cmbLeadType.DataBind()
@@ -94,7 +82,7 @@ Public Class Leadmanagement
                 ' An ldcslno in the query string opens an existing lead. LoadLead stores it in
                 ' hidPrevSlno, which SavePage sends as LDCSLNO. A new lead sends an empty string.
                 If Request("ldcslno") <> "" Then
-                    LoadLead(Request("ldcslno").ToString())
+                    LoadLead(Request("ldcslno"))
                 End If
 
             End If
@@ -213,8 +201,7 @@ Public Class Leadmanagement
                 Return False
             End If
 
-            Dim deathdate As String = ""
-            deathdate = _RegBLL.CheckDeathOfPatient(txtPatientID.Value, 0)
+            Dim deathdate As String = _RegBLL.CheckDeathOfPatient(txtPatientID.Value, 0)
             ' "0" means no death entry. Any other returned value stops the lead.
             If deathdate <> "0" Then
                 RunScript("ShowError('Warning','Already entered in death register. Cannot enter.');", True)
@@ -222,14 +209,11 @@ Public Class Leadmanagement
                 Return False
             End If
 
-            Dim check As New DataTable
-            Dim _chckblck As String = ""
-            check = _RegBLL.CheckBlockPatient(txtPatientID.Value)
+            Dim check As DataTable = _RegBLL.CheckBlockPatient(txtPatientID.Value)
             If check.Rows.Count > 0 Then
-                _chckblck = check.Rows(0)("PTC_STOP").ToString()
                 ' Only PTC_STOP = "Y" stops the lead. A block row with any other value lets it
                 ' through.
-                If _chckblck = "Y" Then
+                If check.Rows(0)("PTC_STOP").ToString() = "Y" Then
                     RunScript("ShowError('Warning','The patient is blocked.');", True)
                     txtPatientID.Disabled = False
                     Return False
@@ -319,28 +303,19 @@ Public Class Leadmanagement
                 hidRelation.Value = IIf(IsDBNull(dt.Rows(0)("RELATIONCODE")), "", dt.Rows(0)("RELATIONCODE"))
 
                 ' A null salutation or sex leaves the current selection unchanged.
-                If IsDBNull(dt.Rows(0)("SalutationCode")) Then
-
-                Else
+                If Not IsDBNull(dt.Rows(0)("SalutationCode")) Then
                     cmbtitle.SelectedValue = dt.Rows(0)("SalutationCode")
 
                 End If
 
-                If IsDBNull(dt.Rows(0)("PTC_SEX")) Then
-
-                Else
+                If Not IsDBNull(dt.Rows(0)("PTC_SEX")) Then
                     cmbGender.SelectedValue = dt.Rows(0)("PTC_SEX")
 
                 End If
 
 
-                ' ToString turns a DBNull e-mail into "", so a null address takes the else branch.
-                If dt.Rows(0)("PTC_EMAIL").ToString() <> "" Then
-                    txtEmail.Value = IIf(IsDBNull(dt.Rows(0)("PTC_EMAIL").ToString()), "", dt.Rows(0)("PTC_EMAIL").ToString())
-                Else
-                    txtEmail.Value = ""
-
-                End If
+                ' ToString turns a DBNull e-mail into "".
+                txtEmail.Value = dt.Rows(0)("PTC_EMAIL").ToString()
 
                 txtAddress1.Disabled = True
                 txtAddress2.Disabled = True
@@ -597,8 +572,7 @@ Public Class Leadmanagement
 
                 If txtNationality.Value <> "" Then
                     _leadDto.PtNationality = dtdefaul.Rows(0)("OPC_NATION").ToString()
-                    Dim _natdata As New DataTable
-                    _natdata = _SettingsBLL.GetNationality(_leadDto.PtNationality, "", "")
+                    Dim _natdata As DataTable = _SettingsBLL.GetNationality(_leadDto.PtNationality, "", "")
                     If _natdata.Rows.Count > 0 Then
                         _leadDto.PtNationalityCode = _natdata.Rows(0)("NC_CODE").ToString()
                         hidNationality.Value = _natdata.Rows(0)("NC_CODE").ToString()
@@ -619,18 +593,14 @@ Public Class Leadmanagement
             _leadDto.LeadDesc = txtdescription.Value
             _leadDto.PtState = hidState.Value
             _leadDto.PtPinCode = txtPin.Value
-            Dim validupto As String
-            validupto = txtFollowupDate.Value
-            If _genfun.ConvertToDate(validupto, _DateTime, "dd/MM/yyyy") Then
+            If _genfun.ConvertToDate(txtFollowupDate.Value, _DateTime, "dd/MM/yyyy") Then
                 _leadDto.FollowUpDt = _DateTime
             Else
                 RunScript("ShowError('Warning','Enter valid follow up date in dd/mm/yyyy format');", False)
                 txtFollowupDate.Focus()
                 Return False
             End If
-            Dim RegDate As String
-            RegDate = txtRegDate.Value
-            If _genfun.ConvertToDate(RegDate, _DateTime, "dd/MM/yyyy") Then
+            If _genfun.ConvertToDate(txtRegDate.Value, _DateTime, "dd/MM/yyyy") Then
                 _leadDto.LDate = _DateTime
             End If
             ' A non-empty LDCSLNO carries the number of the lead opened through ldcslno.
