@@ -41,8 +41,8 @@ Public Class Leadmanagement
             ' GetPatientRegistrationDetails returns no rows, Rows(0) throws, the catch logs it,
             ' and the list binding below is skipped.
             If txtNationality.Value = "" Then
-                Dim dtdefaul As DataTable = regBLL.GetPatientRegistrationDetails()
-                txtNationality.Value = dtdefaul.Rows(0)("OPC_NATION").ToString()
+                Dim dtDefault As DataTable = regBLL.GetPatientRegistrationDetails()
+                txtNationality.Value = dtDefault.Rows(0)("OPC_NATION").ToString()
                 If txtNationality.Value <> "" Then
                     Dim _natdata As DataTable = _SettingsBLL.GetNationality(txtNationality.Value, "", "")
                     If _natdata.Rows.Count > 0 Then
@@ -348,7 +348,7 @@ Public Class Leadmanagement
     ''' Resets the form after a save, or when the enquiry type moves away from "P", and unlocks the
     ''' fields that LoadPatient locked.
     ''' </summary>
-    Private Sub CleanLabels()
+    Private Sub ClearForm()
         txtAddress1.Value = String.Empty
         txtAddress2.Value = String.Empty
         txtAddress3.Value = String.Empty
@@ -566,12 +566,12 @@ Public Class Leadmanagement
             Else
                 ' Uses the same default nationality as Page_Load. Rows(0) assumes at least one
                 ' settings row.
-                Dim dtdefaul As DataTable = New RegistrationBLL().GetPatientRegistrationDetails()
+                Dim dtDefault As DataTable = New RegistrationBLL().GetPatientRegistrationDetails()
 
-                txtNationality.Value = dtdefaul.Rows(0)("OPC_NATION").ToString()
+                txtNationality.Value = dtDefault.Rows(0)("OPC_NATION").ToString()
 
                 If txtNationality.Value <> "" Then
-                    _leadDto.PtNationality = dtdefaul.Rows(0)("OPC_NATION").ToString()
+                    _leadDto.PtNationality = dtDefault.Rows(0)("OPC_NATION").ToString()
                     Dim _natdata As DataTable = _SettingsBLL.GetNationality(_leadDto.PtNationality, "", "")
                     If _natdata.Rows.Count > 0 Then
                         _leadDto.PtNationalityCode = _natdata.Rows(0)("NC_CODE").ToString()
@@ -620,7 +620,7 @@ Public Class Leadmanagement
             ' SavePage returns False without showing a message of its own.
             If result Then
                 _genfun.RunScript(Me, "ShowError('Info','Data saved successfully')", True)
-                CleanLabels()
+                ClearForm()
                 hidPrevSlno.Value = String.Empty
                 chkWithPt.Checked = False
                 cmbEnqFr.ClearSelection()
@@ -710,7 +710,7 @@ Public Class Leadmanagement
                 txtPatientID.Focus()
                 txtPatientID.Disabled = False
             Else
-                CleanLabels()
+                ClearForm()
             End If
         End If
 
