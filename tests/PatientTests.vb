@@ -33,7 +33,7 @@ Public Class PatientTests
     Public Sub PatientSearchWarnsOfUnknownDeadAndBlockedPatients(registered As Boolean, died As String, blockStop As String, warning As String)
         Dim ptNo As String = If(registered, NewPatient(), "T-NOT-REGISTERED")
         If died IsNot Nothing Then Query("INSERT INTO DEATHREGISTER VALUES (@p0, @p1)", ptNo, died)
-        If blockStop IsNot Nothing Then Query("INSERT INTO PATIENTBLOCK VALUES (@p0, 'Dues pending', @p1)", ptNo, blockStop)
+        If blockStop IsNot Nothing Then Query("INSERT INTO PATIENTBLOCK VALUES (@p0, @p1)", ptNo, blockStop)
         Dim client = SignIn()
         Dim page As String = Post(client, GetPage(client, "leadmanagement.aspx"), "chkWithPt=on", "txtPatientID=" & ptNo, "__EVENTTARGET=btPatientSearch")
         Assert.Equal(If(warning Is Nothing, {}, {warning}), Messages(page))
